@@ -1,9 +1,9 @@
-Imports TORTERIO
-Imports TORTERIO.XMLStructure
-Imports TORTERIO.PlugInLib
+Imports ISH
+Imports ISH.XMLStructure
+Imports ISH.PlugInLib
 Imports System.Data
-Imports TORTERIO.XMLStructure.XMLDocument
-Imports TORTERIO.BLL.Common
+Imports ISH.XMLStructure.XMLDocument
+Imports ISH.BLL.Common
 
 Namespace BeheizteFlaeche
 Public Class BHFDataProvider
@@ -11,14 +11,14 @@ Public Class BHFDataProvider
 
 
     Private m_PManager As PlugInManager
-    Private m_ds As TORTERIODataSource
+    Private m_ds As ISHDataSource
 
 
 	Public Sub New()
 
 	End Sub
 
-	Public Sub New(ByVal PManager As PlugInManager, ByVal ds As TORTERIODataSource)
+	Public Sub New(ByVal PManager As PlugInManager, ByVal ds As ISHDataSource)
 		Me.m_PManager = PManager
 		Me.m_ds = ds
 	End Sub
