@@ -39,6 +39,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
 #Region "Initialisierung"
     Private Sub EMBFin_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         m_DockContentHandler = ParentForm
+        AddHandler m_DockContentHandler.FormClosing, Sub() CloseAllReportWindows()
 
         InitializeControlState()
         ' Grids, combo, rights and provider are only set up with a data source. The header below
@@ -294,14 +295,14 @@ Imports ISH.RKVView.CommonUIControls.Tools
                 dts.Columns.Add("Temperatur")
                 dts.Columns.Add("anmerkung")
                 dts.Columns.Add("flaeche")
-                dts.Columns.Add("beheizteflaeche")
+                dts.Columns.Add("energieflaeche")
                 dts.Columns.Add("ZuweisungVon")
                 dts.Columns.Add("ZuweisungAm")
                 Dim drs As DataRow = dts.NewRow()
                 ' The summary grid holds exactly one row with the two area totals.
                 drs("RKV_ID") = "SUMME:"
                 drs("flaeche") = FlaecheSumme
-                drs("beheizteflaeche") = beheizteFlaecheSumme
+                drs("energieflaeche") = beheizteFlaecheSumme
                 dts.Rows.Add(drs)
                 dgSumme.DataSource = dts
                 dgSumme.ColumnHeadersVisible = False
@@ -377,7 +378,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
 
     Private Sub dgSumme_CellFormatting(sender As Object, e As System.Windows.Forms.DataGridViewCellFormattingEventArgs) Handles dgSumme.CellFormatting
         Try
-            If dgSumme.Columns(e.ColumnIndex).Name = "colbehFlaeche" OrElse dgSumme.Columns(e.ColumnIndex).Name = "colFlaeche" Then
+            If dgSumme.Columns(e.ColumnIndex).Name = "colEnergieFlaeche" OrElse dgSumme.Columns(e.ColumnIndex).Name = "colFlaeche" Then
                 ' Shows the area sums with two decimals.
                 e.Value = FormatNumber(e.Value, 2)
             End If
@@ -457,6 +458,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
                 End If
                 m_EnableEvents = True
             End If
+            UpdateReportWindows()
         Catch ex As Exception
 
         End Try

@@ -96,6 +96,7 @@ End Class
 Public Module Program
     <STAThread>
     Public Sub Main(ByVal args As String())
+        Console.OutputEncoding = New Text.UTF8Encoding(False)
         Dim host As New Host(If(args.Length > 0, args(0), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "garlaren.db")))
         host.Show()
         Application.Run(host.PlanForm)

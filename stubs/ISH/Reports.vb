@@ -71,8 +71,16 @@ Namespace ISH.BLL.LROOE
                     p.Value = param.Value
                     cmd.Parameters.Add(p)
                 Next
+                ' Filled like a data adapter does, without the columns' lengths and keys.
                 Using reader As IDataReader = cmd.ExecuteReader()
-                    args.Data.Load(reader)
+                    For i As Integer = 0 To reader.FieldCount - 1
+                        args.Data.Columns.Add(reader.GetName(i), reader.GetFieldType(i))
+                    Next
+                    While reader.Read()
+                        Dim values(reader.FieldCount - 1) As Object
+                        reader.GetValues(values)
+                        args.Data.Rows.Add(values)
+                    End While
                 End Using
             End Using
             RaiseEvent UpdateReportDataSetEvent(Me, args)

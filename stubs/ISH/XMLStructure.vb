@@ -69,6 +69,8 @@ Namespace ISH.XMLStructure
 
         Private Function CreateCommand(ByVal Sql As String) As SqliteCommand
             Sql = Regex.Replace(Sql, "convert\s*\(\s*float\s*,\s*([^()]+?)\s*\)", "cast($1 as real)", RegexOptions.IgnoreCase)
+            ' LEFT is a join keyword to SQLite's parser: quoted, it names the function.
+            Sql = Regex.Replace(Sql, "\bleft\s*\(", "[left](", RegexOptions.IgnoreCase)
             Sql = Regex.Replace(Sql, "\bint\s+identity\s*\(\s*\d+\s*,\s*\d+\s*\)\s+primary\s+key", "INTEGER PRIMARY KEY", RegexOptions.IgnoreCase)
             Return New SqliteCommand(Sql, CType(Connection, SqliteConnection))
         End Function

@@ -1,0 +1,124 @@
+' Assign, delete, edit and save, all rooms, categories dialog, zoom and help, from the example host.
+Public Class EditTests
+    Inherits HostTest
+
+    Private Const EG_R001 As String = "LG0001GEB01E00R001"
+    Private Const EG_R002 As String = "LG0001GEB01E00R002"
+    Private Const EG_R003 As String = "LG0001GEB01E00R003"
+    Private Const OG_R002 As String = "LG0001GEB01E01R002"
+    Private Const OG_L001 As String = "LG0001GEB01E01L001"
+
+    Private Function Rows(ByVal Id As String) As Long
+        Return DataSource.GetFirstRow("select count(*) as n from t_em_energieflaechen where rkv_id='" & Id & "'")("n")
+    End Function
+
+    <Fact>
+    Public Sub AssignInsertsFirstThenUpdatesAndPublishes()
+        SelectPlan(EG_R003, OG_L001)
+        Find(Of NumericUpDown)("NumericUpDown1").Value = 40
+        Click("cmdAddZuweisung")
+        Assert.Equal({"40", "40"}, Column("dgRaum", "colPrz"))
+        Assert.Equal({"4,9", "3,5"}, Column("dgRaum", "colEnergieFlaeche"))
+        Assert.Equal({"Anna Berger", Today.Day & "." & Today.Month & "." & Today.Year}, {"colUID", "colDate"}.Select(Function(c) Cell("dgRaum", 0, c)))
+        Assert.Equal("8,40", Cell("dgSumme", 0, "colEnergieFlaeche"))
+        Assert.Contains(EG_R003 & Environment.NewLine & "  ProzentBeheizte Fläche = 40", Output.ToString())
+
+        Find(Of NumericUpDown)("NumericUpDown1").Value = 0
+        Click("cmdAddZuweisung")
+        Assert.Equal({"0", "0"}, Column("dgRaum", "colPrz"))
+        Assert.Equal(1L, Rows(EG_R003))
+        Assert.Contains(EG_R003 & Environment.NewLine & "  ProzentBeheizte Fläche = 0", Output.ToString())
+        Assert.Contains("  ZustandBeheizte Fläche = Nein", Output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub DeleteRemovesTheCategorysRowsAfterYesOnly()
+        SelectPlan(EG_R001, EG_R002, OG_R002)
+        Dim question As String = Answer(DialogResult.No, Sub() Click("cmdDelZuweisung"))
+        Assert.Equal("Alle Zuweisungen der ausgewählten Räume werden gelöscht." & vbLf & "Wollen Sie das wirklich durchführen?", question)
+        Assert.Equal({"100", "50", ""}, Column("dgRaum", "colPrz"))
+
+        Answer(DialogResult.Yes, Sub() Click("cmdDelZuweisung"))
+        Assert.Equal({"", "", ""}, Column("dgRaum", "colPrz"))
+        Assert.Equal({0L, 0L, 1L}, {EG_R001, EG_R002, OG_R002}.Select(AddressOf Rows))
+    End Sub
+
+    <Fact>
+    Public Sub GridEditsAreCheckedThenSavedOrDiscarded()
+        SelectPlan(EG_R001, EG_R002)
+        Dim grid As DataGridView = Find(Of DataGridView)("dgRaum")
+        For Each wrong As String In {"120", "-1", "abc"}
+            Assert.Equal("Kein gültiger Wert (zw. 0 und 100)!", Answer(DialogResult.OK, Sub() Edit(grid, 1, "colPrz", wrong)))
+        Next
+        Assert.False(Find(Of Button)("cmdSave").Enabled)
+        Assert.Null(Answer(DialogResult.OK, Sub() Edit(grid, 0, "colPrz", "")))
+        Edit(grid, 1, "colPrz", "75")
+        Edit(grid, 1, "colTemp", "22")
+        Edit(grid, 1, "colAnmerkung", "Flur")
+        Assert.True(Find(Of Button)("cmdSave").Enabled)
+        Assert.True(Find(Of Button)("cmdClose").Enabled)
+        Click("cmdSave")
+        Assert.Equal({"0", "75"}, Column("dgRaum", "colPrz"))
+        Assert.Equal({"13,5", "22", "Flur"}, {"colEnergieFlaeche", "colTemp", "colAnmerkung"}.Select(Function(c) Cell("dgRaum", 1, c)))
+        Assert.False(Find(Of Button)("cmdSave").Enabled)
+
+        Edit(grid, 1, "colPrz", "10")
+        Click("cmdClose")
+        Assert.Equal("75", Cell("dgRaum", 1, "colPrz"))
+        Assert.False(Find(Of Button)("cmdClose").Enabled)
+    End Sub
+
+    <Fact>
+    Public Sub AllRoomsListsEveryRoomAndAirSpaceOfThePlan()
+        SelectPlan(EG_R001)
+        Click("cmdAlleRaeume")
+        Assert.Equal(Host.Plan.GraphDoc.GraphObjects.Select(Function(o) o.RKVId), Column("dgRaum", "colRKVID"))
+    End Sub
+
+    <Fact>
+    Public Sub CategoriesDialogAddsAndDeletesCategories()
+        SelectPlan(EG_R001)
+        Dim listed As String() = Nothing, added As String = Nothing, refused As String = Nothing, afterDelete As String() = Nothing
+        OnForm("FAddBereich", Sub(frm)
+                                  Dim grid As DataGridView = Find(Of DataGridView)("dgBereich", frm)
+                                  Dim names = Function() grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("colBereich").Value)).ToArray()
+                                  listed = names()
+                                  For Each name As String In {"Lüftung", "Warmwasser"}
+                                      Find(Of TextBox)("tbBereich", frm).Text = name
+                                      added = Answer(DialogResult.OK, Sub() Click("cmdAdd", frm))
+                                  Next
+                                  refused = Answer(DialogResult.OK, Sub() ClickContent(grid, 0, "colDelete"))
+                                  Answer(DialogResult.Yes, Sub() ClickContent(grid, 3, "colDelete"))
+                                  afterDelete = names()
+                                  Click("cmdSchließen", frm)
+                              End Sub, Sub() Click("cmdAddAuswahl"))
+        Assert.Equal({"Beheizte Fläche", "Gekühlte Fläche"}, listed)
+        Assert.Equal("Speichern erfolgreich.", added)
+        Assert.Equal("Es sind noch Zuweisungen vorhanden. Löschung nicht möglich.", refused)
+        Assert.Equal({"Beheizte Fläche", "Gekühlte Fläche", "Lüftung"}, afterDelete)
+        Dim combo As ComboBox = Find(Of ComboBox)("cbAuswahl")
+        Assert.Equal(afterDelete, combo.Items.Cast(Of Object).Select(Function(i) combo.GetItemText(i)))
+    End Sub
+
+    <Fact>
+    Public Sub RKVIDLinkZoomsToThePlanObjectAndSelectsIt()
+        SelectPlan(EG_R001, EG_R002)
+        ClickContent(Find(Of DataGridView)("dgRaum"), 1, "colRKVID")
+        Assert.Contains("Zoom: " & EG_R002, Output.ToString())
+        Assert.Equal({EG_R002}, Host.PlanList.SelectedItems.Cast(Of Object).Select(Function(o) o.ToString()))
+        Assert.Equal({EG_R002}, Column("dgRaum", "colRKVID"))
+    End Sub
+
+    <Fact>
+    Public Sub HelpButtonShowsThePlugInsHelpPage()
+        Click("cmdHelp", Header)
+        Assert.Contains("Hilfe: ms-its:EnergieFlaechen.chm::/EnergieFlaechen.htm", Output.ToString())
+    End Sub
+
+    <Fact>
+    Public Sub SumRowShowsTheEnergyAreaInItsColumnWithTwoDecimals()
+        SelectPlan(EG_R002)
+        Assert.Equal({"SUMME:", "18,00", "9,00"}, {"colRKVID", "colFlaeche", "colEnergieFlaeche"}.Select(Function(c) Cell("dgSumme", 0, c)))
+        Assert.Equal(9, Find(Of DataGridView)("dgSumme").Columns.Count)
+    End Sub
+End Class
