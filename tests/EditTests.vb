@@ -2,12 +2,6 @@
 Public Class EditTests
     Inherits HostTest
 
-    Private Const EG_R001 As String = "LG0001GEB01E00R001"
-    Private Const EG_R002 As String = "LG0001GEB01E00R002"
-    Private Const EG_R003 As String = "LG0001GEB01E00R003"
-    Private Const OG_R002 As String = "LG0001GEB01E01R002"
-    Private Const OG_L001 As String = "LG0001GEB01E01L001"
-
     Private Function Rows(ByVal Id As String) As Long
         Return DataSource.GetFirstRow("select count(*) as n from t_em_energieflaechen where rkv_id='" & Id & "'")("n")
     End Function
@@ -45,7 +39,8 @@ Public Class EditTests
 
     <Fact>
     Public Sub GridEditsAreCheckedThenSavedOrDiscarded()
-        SelectPlan(EG_R001, EG_R002)
+        SelectPlan(EG_R001, EG_R002, EG_R003)
+        Find(Of NumericUpDown)("NumericUpDown1").Value = 30
         Dim grid As DataGridView = Find(Of DataGridView)("dgRaum")
         For Each wrong As String In {"120", "-1", "abc"}
             Assert.Equal("Kein gültiger Wert (zw. 0 und 100)!", Answer(DialogResult.OK, Sub() Edit(grid, 1, "colPrz", wrong)))
@@ -55,11 +50,14 @@ Public Class EditTests
         Edit(grid, 1, "colPrz", "75")
         Edit(grid, 1, "colTemp", "22")
         Edit(grid, 1, "colAnmerkung", "Flur")
+        Edit(grid, 2, "colTemp", "18")
         Assert.True(Find(Of Button)("cmdSave").Enabled)
         Assert.True(Find(Of Button)("cmdClose").Enabled)
         Click("cmdSave")
-        Assert.Equal({"0", "75"}, Column("dgRaum", "colPrz"))
-        Assert.Equal({"13,5", "22", "Flur"}, {"colEnergieFlaeche", "colTemp", "colAnmerkung"}.Select(Function(c) Cell("dgRaum", 1, c)))
+        ' A row without a stored entry is inserted with the spin box's percentage alone.
+        Assert.Equal({"0", "75", "30"}, Column("dgRaum", "colPrz"))
+        Assert.Equal({"21", "22", ""}, Column("dgRaum", "colTemp"))
+        Assert.Equal({"13,5", "Flur"}, {"colEnergieFlaeche", "colAnmerkung"}.Select(Function(c) Cell("dgRaum", 1, c)))
         Assert.False(Find(Of Button)("cmdSave").Enabled)
 
         Edit(grid, 1, "colPrz", "10")

@@ -8,6 +8,14 @@ Imports ISH.XMLStructure
 Public MustInherit Class HostTest
     Implements IDisposable
 
+    ' Rooms and the air space of the sample property LG0001: ground floor E00, upper floor E01.
+    Protected Const EG_R001 As String = "LG0001GEB01E00R001"
+    Protected Const EG_R002 As String = "LG0001GEB01E00R002"
+    Protected Const EG_R003 As String = "LG0001GEB01E00R003"
+    Protected Const OG_R001 As String = "LG0001GEB01E01R001"
+    Protected Const OG_R002 As String = "LG0001GEB01E01R002"
+    Protected Const OG_L001 As String = "LG0001GEB01E01L001"
+
     Protected ReadOnly Host As ExampleHost.Host
     Protected ReadOnly Output As New IO.StringWriter
     Private ReadOnly m_Console As IO.TextWriter = Console.Out

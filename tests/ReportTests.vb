@@ -4,9 +4,6 @@ Imports ISH.BLL.LROOE
 Public Class ReportTests
     Inherits HostTest
 
-    Private Const EG_R001 As String = "LG0001GEB01E00R001"
-    Private Const EG_R002 As String = "LG0001GEB01E00R002"
-
     Private Function OpenReport() As FReports
         Click("cmdReport", Header)
         Return Application.OpenForms.OfType(Of FReports).Last()
@@ -24,6 +21,8 @@ Public Class ReportTests
 
     <Fact>
     Public Sub ReportShowsHeatedAreaRoomHeightAndHeatedFloorAreaPerFloorWithTotals()
+        Click("cmdReport", Header)
+        Assert.Empty(Application.OpenForms.OfType(Of FReports))
         SelectPlan(EG_R001)
         Dim report As FReports = OpenReport()
         Assert.Equal("LG0001%", report.SQLParameters("@rkvid"))

@@ -4,13 +4,6 @@ Imports ISH.BLL
 Public Class StartTests
     Inherits HostTest
 
-    Private Const EG_R001 As String = "LG0001GEB01E00R001"
-    Private Const EG_R002 As String = "LG0001GEB01E00R002"
-    Private Const EG_R003 As String = "LG0001GEB01E00R003"
-    Private Const OG_R001 As String = "LG0001GEB01E01R001"
-    Private Const OG_R002 As String = "LG0001GEB01E01R002"
-    Private Const OG_L001 As String = "LG0001GEB01E01L001"
-
     <Fact>
     Public Sub OpenShowsHeaderCategoriesAndRegistersTheProvider()
         Assert.Equal("Energiebenutzte Flächen", Header.Title)
