@@ -232,22 +232,22 @@ Imports ISH.RKVView.CommonUIControls.Tools
                     "inner join qrr_raum on qrr_raum.rkv_id = embf.rkv_id " & vbNewLine
                     strsql = strsql & " where embf.rkv_id='" & SqlText(strRKV_ID) & "' and bereich='" & SqlText(cbAuswahl.Text) & "'"
 
-                    ' For these two categories a UNION adds matches from air spaces, so selected
-                    ' air spaces show their values as well as rooms.
+                    ' For these two categories a UNION adds matches from air spaces of the same
+                    ' category, so selected air spaces show their values as well as rooms.
                     If cbAuswahl.Text = "Beheizte Fläche" Then
                         strsql = strsql & "union select embf.*,[name] as username ,qrr_luftraum.flaeche, convert(float,qrr_luftraum.flaeche) * [percent]/100 as EnergieFlaeche,'Luftraum' " & vbNewLine
                         strsql = strsql & " from t_em_energieFlaechen embf " & _
                          " left join t_em_energieflaechen_bereiche embfb on embf.bereichsid=embfb.autoid" & vbNewLine & _
                          " left join ixuser on embf.chuid = ixuser.id " & _
                          "inner join qrr_luftraum on qrr_luftraum.rkv_id = embf.rkv_id " & vbNewLine
-                        strsql = strsql & " where embf.rkv_id='" & SqlText(strRKV_ID) & "'"
+                        strsql = strsql & " where embf.rkv_id='" & SqlText(strRKV_ID) & "' and bereich='" & SqlText(cbAuswahl.Text) & "'"
                     ElseIf cbAuswahl.Text = "Gekühlte Fläche" Then
                         strsql = strsql & "union select embf.*,[name] as username ,qrr_luftraum.flaeche, convert(float,qrr_luftraum.flaeche) * [percent]/100 as EnergieFlaeche,'Luftraum' " & vbNewLine
                         strsql = strsql & " from t_em_energieFlaechen embf " & _
                       " left join t_em_energieflaechen_bereiche embfb on embf.bereichsid=embfb.autoid" & vbNewLine & _
                       " left join ixuser on embf.chuid = ixuser.id " & _
                       "inner join qrr_luftraum on qrr_luftraum.rkv_id = embf.rkv_id " & vbNewLine
-                        strsql = strsql & " where embf.rkv_id='" & SqlText(strRKV_ID) & "'"
+                        strsql = strsql & " where embf.rkv_id='" & SqlText(strRKV_ID) & "' and bereich='" & SqlText(cbAuswahl.Text) & "'"
                     End If
 
 
@@ -349,6 +349,8 @@ Imports ISH.RKVView.CommonUIControls.Tools
                     e.Cancel = False
                 Else
                     MsgBox("Kein gültiger Wert (zw. 0 und 100)!", MsgBoxStyle.Information)
+                    ' The cell gets back its stored value, so the box comes once.
+                    dgRaum.CancelEdit()
                     e.Cancel = True
                 End If
             End If

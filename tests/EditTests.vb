@@ -42,8 +42,17 @@ Public Class EditTests
         SelectPlan(EG_R001, EG_R002, EG_R003)
         Find(Of NumericUpDown)("NumericUpDown1").Value = 30
         Dim grid As DataGridView = Find(Of DataGridView)("dgRaum")
+        ' As a user: the plug-in's window is active and the grid has the focus; a wrong value is
+        ' typed into the cell, which is then left. One box comes up and the stored value is back.
+        Host.Container.Activate()
+        WaitFor(Function() Form.ActiveForm Is Host.Container)
+        grid.Focus()
         For Each wrong As String In {"120", "-1", "abc"}
-            Assert.Equal("Kein gültiger Wert (zw. 0 und 100)!", Answer(DialogResult.OK, Sub() Edit(grid, 1, "colPrz", wrong)))
+            grid.CurrentCell = grid.Rows(1).Cells("colPrz")
+            grid.BeginEdit(True)
+            grid.EditingControl.Text = wrong
+            Assert.Equal({"Kein gültiger Wert (zw. 0 und 100)!"}, AnswerEach(Sub() grid.CurrentCell = grid.Rows(2).Cells("colPrz"), AddressOf grid.CancelEdit))
+            Assert.Equal("50", Cell("dgRaum", 1, "colPrz"))
         Next
         Assert.False(Find(Of Button)("cmdSave").Enabled)
         Assert.Null(Answer(DialogResult.OK, Sub() Edit(grid, 0, "colPrz", "")))

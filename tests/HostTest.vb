@@ -104,6 +104,28 @@ Public MustInherit Class HostTest
     End Function
 
     ''' <summary>
+    ''' Runs the trigger and pumps on while the window manager answers, two seconds; answers each
+    ''' MsgBox with OK and returns their texts. From the second box on, Break runs first, so a box
+    ''' that comes back without end ends all the same.
+    ''' </summary>
+    Protected Shared Function AnswerEach(ByVal Trigger As Action, ByVal Break As Action) As List(Of String)
+        Dim shown As New List(Of String)
+        Dim timer As New Timer With {.Interval = 50}
+        AddHandler timer.Tick, Sub()
+                                   Dim box As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.GetType().Name = "MessageBoxForm" AndAlso f.DialogResult = DialogResult.None)
+                                   If box Is Nothing Then Return
+                                   If shown.Count > 0 Then Break()
+                                   shown.Add(CStr(box.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(box)))
+                                   box.DialogResult = DialogResult.OK
+                               End Sub
+        timer.Start()
+        Trigger()
+        WaitFor(Function() False)
+        timer.Dispose()
+        Return shown
+    End Function
+
+    ''' <summary>
     ''' Types a value into a grid cell and leaves the cell.
     ''' </summary>
     Protected Shared Sub Edit(ByVal Grid As DataGridView, ByVal Row As Integer, ByVal Column As String, ByVal Value As String)

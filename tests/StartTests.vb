@@ -34,12 +34,22 @@ Public Class StartTests
 
     <Fact>
     Public Sub AnotherCategoryReloadsTheGrid()
-        SelectPlan(OG_R001, OG_R002)
-        Assert.Equal({"100", ""}, Column("dgRaum", "colPrz"))
-        Find(Of ComboBox)("cbAuswahl").SelectedIndex = 1
+        SelectPlan(OG_R001, OG_R002, OG_L001)
+        Assert.Equal({"100", "", "100"}, Column("dgRaum", "colPrz"))
+        Dim combo As ComboBox = Find(Of ComboBox)("cbAuswahl")
+        combo.SelectedIndex = 1
         Pump()
-        Assert.Equal({"", "100"}, Column("dgRaum", "colPrz"))
+        Assert.Equal({"", "100", ""}, Column("dgRaum", "colPrz"))
         Assert.Equal("Serverraum", Cell("dgRaum", 1, "colAnmerkung"))
+
+        ' An air space shows its share of the chosen category alone.
+        SelectPlan(OG_L001)
+        Find(Of NumericUpDown)("NumericUpDown1").Value = 30
+        Click("cmdAddZuweisung")
+        Assert.Equal({"30"}, Column("dgRaum", "colPrz"))
+        combo.SelectedIndex = 0
+        Pump()
+        Assert.Equal({"100"}, Column("dgRaum", "colPrz"))
     End Sub
 
     <Fact>
