@@ -519,17 +519,18 @@ Imports ISH.RKVView.CommonUIControls.Tools
     Private Sub cmdSave_Click(sender As Object, e As System.EventArgs) Handles cmdSave.Click
 
         Try
+            ' The grid's open row edit is ended first, so that row counts as Modified too.
+            dgRaum.BindingContext(m_dt).EndCurrentEdit()
             For Each dzRow As DataRow In m_dt.Rows
                 ' Only Modified rows are written. LoadDgDaten ends with AcceptChanges, so every
                 ' loaded row starts out unchanged.
                 If dzRow.RowState = DataRowState.Modified Then
                     Dim sqlone As String = ""
-                    ' A row with no stored entry for this category gets inserted with the spin box
-                    ' value as its percentage. Only an existing entry takes percent, remark and
-                    ' temperature from the grid.
+                    ' A row with no stored entry for this category gets inserted, an existing entry
+                    ' updated; both take percent, remark and temperature from the grid.
                     If m_datasource.RunQuery("select rkv_id from t_em_energieflaechen where rkv_id='" & SqlText(dzRow("rkv_id")) & "' and bereichsid='" & cbAuswahl.SelectedValue & "'").Rows.Count = 0 Then
-                        sqlone = "insert into t_em_energieflaechen(rkv_id,Bereichsid,[percent],chuid,chdat) values" & vbNewLine
-                        sqlone = sqlone & "('" & SqlText(dzRow("rkv_id")) & "','" & cbAuswahl.SelectedValue & "','" & NumericUpDown1.Value & "'," & m_UID & ",getdate())"
+                        sqlone = "insert into t_em_energieflaechen(rkv_id,Bereichsid,[percent],anmerkung,temperatur,chuid,chdat) values" & vbNewLine
+                        sqlone = sqlone & "('" & SqlText(dzRow("rkv_id")) & "','" & cbAuswahl.SelectedValue & "','" & SqlText(dzRow("percent")) & "','" & SqlText(dzRow("anmerkung")) & "','" & SqlText(dzRow("temperatur")) & "'," & m_UID & ",getdate())"
                     Else
                         sqlone = "update t_em_energieflaechen set [percent]='" & SqlText(dzRow("percent")) & "',anmerkung='" & SqlText(dzRow("anmerkung")) & "',temperatur='" & SqlText(dzRow("temperatur")) & "', chuid=" & m_UID & ",chdat=getdate()" & _
                         " where rkv_id='" & SqlText(dzRow("rkv_id")) & "' and bereichsid='" & cbAuswahl.SelectedValue & "'"
@@ -543,7 +544,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
             LoadDgDaten()
             m_DataProvider.PublishAll(XMLDocument.XMLDoc.CurrentXMLDoc)
         Catch ex As Exception
-
+            MsgBox("Fehler beim Speichern!", MsgBoxStyle.Critical, "Speichern...")
         End Try
     End Sub
     Private Sub cmdClose_Click(sender As Object, e As System.EventArgs) Handles cmdClose.Click

@@ -92,6 +92,7 @@ Partial Class FAddBereich
         Me.dgBereich.AllowUserToDeleteRows = False
         Me.dgBereich.AllowUserToOrderColumns = True
         DataGridViewCellStyle1.BackColor = System.Drawing.Color.FromArgb(CType(CType(253, Byte), Integer), CType(CType(255, Byte), Integer), CType(CType(223, Byte), Integer))
+        Me.dgBereich.AlternatingRowsDefaultCellStyle = DataGridViewCellStyle1
         Me.dgBereich.Anchor = CType((((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
             Or System.Windows.Forms.AnchorStyles.Left) _
             Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
@@ -104,6 +105,7 @@ Partial Class FAddBereich
         DataGridViewCellStyle2.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle2.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle2.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgBereich.ColumnHeadersDefaultCellStyle = DataGridViewCellStyle2
         Me.dgBereich.ColumnHeadersHeightSizeMode = System.Windows.Forms.DataGridViewColumnHeadersHeightSizeMode.AutoSize
         Me.dgBereich.Columns.AddRange(New System.Windows.Forms.DataGridViewColumn() {Me.colBereich, Me.colAutoid, Me.colDelete})
         DataGridViewCellStyle3.Alignment = System.Windows.Forms.DataGridViewContentAlignment.MiddleLeft
@@ -113,6 +115,7 @@ Partial Class FAddBereich
         DataGridViewCellStyle3.SelectionBackColor = System.Drawing.Color.Khaki
         DataGridViewCellStyle3.SelectionForeColor = System.Drawing.SystemColors.ControlText
         DataGridViewCellStyle3.WrapMode = System.Windows.Forms.DataGridViewTriState.[False]
+        Me.dgBereich.DefaultCellStyle = DataGridViewCellStyle3
         Me.dgBereich.EnableHeadersVisualStyles = False
         Me.dgBereich.Location = New System.Drawing.Point(10, 65)
         Me.dgBereich.MultiSelect = False
@@ -124,6 +127,7 @@ Partial Class FAddBereich
         DataGridViewCellStyle4.SelectionBackColor = System.Drawing.SystemColors.Highlight
         DataGridViewCellStyle4.SelectionForeColor = System.Drawing.SystemColors.HighlightText
         DataGridViewCellStyle4.WrapMode = System.Windows.Forms.DataGridViewTriState.[True]
+        Me.dgBereich.RowHeadersDefaultCellStyle = DataGridViewCellStyle4
         Me.dgBereich.RowHeadersWidth = 25
         Me.dgBereich.SelectionMode = System.Windows.Forms.DataGridViewSelectionMode.FullRowSelect
         Me.dgBereich.Size = New System.Drawing.Size(334, 150)

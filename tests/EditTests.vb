@@ -59,17 +59,26 @@ Public Class EditTests
         Edit(grid, 1, "colPrz", "75")
         Edit(grid, 1, "colTemp", "22")
         Edit(grid, 1, "colAnmerkung", "Flur")
+        Edit(grid, 2, "colPrz", "60")
         Edit(grid, 2, "colTemp", "18")
         Assert.True(Find(Of Button)("cmdSave").Enabled)
         Assert.True(Find(Of Button)("cmdClose").Enabled)
         Click("cmdSave")
-        ' A row without a stored entry is inserted with the spin box's percentage alone.
-        Assert.Equal({"0", "75", "30"}, Column("dgRaum", "colPrz"))
-        Assert.Equal({"21", "22", ""}, Column("dgRaum", "colTemp"))
+        ' A row without a stored entry is inserted with its edited values, not the spin box's.
+        Assert.Equal({"0", "75", "60"}, Column("dgRaum", "colPrz"))
+        Assert.Equal({"21", "22", "18"}, Column("dgRaum", "colTemp"))
         Assert.Equal({"13,5", "Flur"}, {"colEnergieFlaeche", "colAnmerkung"}.Select(Function(c) Cell("dgRaum", 1, c)))
         Assert.False(Find(Of Button)("cmdSave").Enabled)
+        ' An edit in the first row is still open in the grid when Save is clicked; it is saved too.
+        Edit(grid, 0, "colTemp", "20")
+        Click("cmdSave")
+        Assert.Equal("20", Cell("dgRaum", 0, "colTemp"))
 
         Edit(grid, 1, "colPrz", "10")
+        ' A statement that the database refuses is reported, and the edit stays to be saved.
+        DataSource.ExcecuteNonQuery("create trigger refuse before update on t_em_energieflaechen begin select raise(abort, 'refused'); end")
+        Assert.Equal("Fehler beim Speichern!", Answer(DialogResult.OK, Sub() Click("cmdSave")))
+        Assert.True(Find(Of Button)("cmdSave").Enabled)
         Click("cmdClose")
         Assert.Equal("75", Cell("dgRaum", 1, "colPrz"))
         Assert.False(Find(Of Button)("cmdClose").Enabled)
