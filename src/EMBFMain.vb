@@ -37,7 +37,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
     Private m_ReportWindows As Dictionary(Of System.Guid, BLL.LROOE.FReports) = New Dictionary(Of System.Guid, BLL.LROOE.FReports)
 
 #Region "Initialisierung"
-    Private Sub EMBFin_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
+    Private Sub EMBFMain_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         m_DockContentHandler = ParentForm
         AddHandler m_DockContentHandler.FormClosing, Sub() CloseAllReportWindows()
 
@@ -120,9 +120,9 @@ Imports ISH.RKVView.CommonUIControls.Tools
 
         Me.ResumeLayout(True)
         ' Positions the labels once now instead of waiting for the first resize.
-        FLMain_Resize(Me, New EventArgs)
+        EMBFMain_Resize(Me, New EventArgs)
     End Sub
-    Private Sub FLMain_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
+    Private Sub EMBFMain_Resize(sender As Object, e As System.EventArgs) Handles MyBase.Resize
         ' Centers the label horizontally. Example: 681 / 2 - 240 / 2 gives about 220.
         lblNoDataSource.Location = New Point(panMain.Width / 2 - lblNoDataSource.Width / 2, panFL.Height / 2)
         lblNotSelected.Location = New Point(panMain.Width / 2 - lblNotSelected.Width / 2, panFL.Height / 2)
