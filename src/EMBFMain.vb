@@ -163,9 +163,9 @@ Imports ISH.RKVView.CommonUIControls.Tools
             Dim col3 As ISH_LinkColumn
             ' Only dgRaum gets a link column. Clicking an RKVID there zooms to the matching
             ' graphic object.
-            If dgv.Name = "dgRaum" Then '1.
+            If dgv.Name = "dgRaum" Then
                 col3 = New ISH_LinkColumn
-                col3.Width = "150"
+                col3.Width = 150
 
                 col3.Name = "colRKVID"
                 col3.HeaderText = "RKVID"
@@ -362,7 +362,6 @@ Imports ISH.RKVView.CommonUIControls.Tools
         Try
             If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then
                 If dgRaum.Columns(e.ColumnIndex).Name = "colRKVID" Then
-                    Dim row As DataGridViewRow = dgRaum.Rows(e.RowIndex)
                     For Each objGraph As ISHGraphObjects.ISHGBase In XMLDocument.XMLDoc.CurrentXMLDoc.GraphDoc.GraphObjects
                         ' Stops at the first graphic object whose RKVId equals the clicked cell.
                         If Not objGraph Is Nothing AndAlso objGraph.RKVId = dgRaum.Rows(e.RowIndex).Cells(e.ColumnIndex).Value Then
@@ -499,7 +498,6 @@ Imports ISH.RKVView.CommonUIControls.Tools
                 Dim sqlone As String
                 For Each strRKVId As String In m_arrRKVIds
 
-                    sqlone = ""
                     ' Deletes only the rows of the category selected in the combo for each
                     ' selected id.
                     sqlone = "delete from t_em_energieflaechen where rkv_id='" & SqlText(strRKVId) & "' and bereichsid=" & cbAuswahl.SelectedValue
@@ -636,7 +634,7 @@ Imports ISH.RKVView.CommonUIControls.Tools
             Dim arrRoomIds As String() = Common.ObjectKeyProvider.GetFloorIds_FromROOMs_SQLIn.Split(",")
             ' Takes six characters starting at index 1 of the returned id list. A shorter list
             ' throws, the catch swallows it, and no report opens.
-            Dim strLiegId As String = RKVIds.ToString.Substring(1, 6)
+            Dim strLiegId As String = RKVIds.Substring(1, 6)
 
 
             If strLiegId <> String.Empty Then

@@ -38,7 +38,7 @@ Public Class FAddBereich
         Try
             ' Doubling single quotes keeps an apostrophe in the name from ending the SQL string
             ' literal.
-            Dim query As String = "insert into t_em_energieflaechen_bereiche(Bereich) values('" & Me.tbBereich.Text.ToString.Replace("'", "''") & "')"
+            Dim query As String = "insert into t_em_energieflaechen_bereiche(Bereich) values('" & Me.tbBereich.Text.Replace("'", "''") & "')"
             m_ds.ExcecuteNonQuery(query)
             MsgBox("Speichern erfolgreich.")
             ' Reload so the new entry appears in sorted order.

@@ -112,7 +112,7 @@ Public Class BHFDataProvider
                         For Each r As DataRow In de.Group
                             Dim prozent As String = IIf(IsDBNull(r.Item("percent")), "0", r.Item("percent").ToString)
 
-                            Dim bv As New PropertyValue("Prozent" & r.Item("Bereich").ToString, prozent.ToString, "Prozent", r.Item("Bereich").ToString, "Prozent", GetType(String).FullName)
+                            Dim bv As New PropertyValue("Prozent" & r.Item("Bereich").ToString, prozent, "Prozent", r.Item("Bereich").ToString, "Prozent", GetType(String).FullName)
                             bvValues.Add(bv.Name, bv)
 
                             bv = New PropertyValue("Temperatur" & r.Item("Bereich").ToString, r.Item("Temperatur").ToString, "Temperatur", r.Item("Bereich").ToString, "Temperatur", GetType(String).FullName)
@@ -122,7 +122,7 @@ Public Class BHFDataProvider
                             bvValues.Add(bv.Name, bv)
 
 
-                            If prozent.ToString() = 0 Then
+                            If prozent = 0 Then
                                 bv = New PropertyValue("Zustand" & r.Item("Bereich").ToString, "Nein", r.Item("Bereich").ToString, r.Item("Bereich").ToString, r.Item("Bereich").ToString, GetType(String).FullName)
                                 bvValues.Add(bv.Name, bv)
                             Else
